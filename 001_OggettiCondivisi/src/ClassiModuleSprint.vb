@@ -67,6 +67,9 @@ Public Class FasceConsumi
     Public Property ValoreClassi As FasceClassi
 End Class
 
+Public Class FasceClassi
+End Class
+
 Public Class PrezzoProfiloStampa
     Public Property NomeProfilo As String
     Public Property PrA As Double

@@ -8,7 +8,8 @@ Imports System.Windows.Controls
 Imports System.Windows.Data
 Imports System.Windows.Media.Animation
 Imports OggettiCondivisi
-Imports OggettiCondivisi.WsScambio
+Imports scambioSoapClient = OggettiCondivisi.WsScambio.scambioSoapClient
+Imports VersioneAttualeSprintCompletedEventArgs = OggettiCondivisi.WsScambio.VersioneAttualeSprintCompletedEventArgs
 
 ''' <summary>
 ''' Logica di interazione per MainWindow.xaml

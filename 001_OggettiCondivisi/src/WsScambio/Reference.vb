@@ -55,6 +55,25 @@ Namespace WsScambio
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"), _
      System.Diagnostics.DebuggerStepThroughAttribute(), _
      System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced), _
+     System.ServiceModel.MessageContractAttribute(WrapperName:="RiceviBloccoResponse", WrapperNamespace:="http://tempuri.org/", IsWrapped:=True)> _
+    Partial Public Class RiceviBloccoResponse
+
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)> _
+        Public RiceviBloccoResult As Boolean
+
+        Public Sub New()
+            MyBase.New()
+        End Sub
+
+        Public Sub New(ByVal RiceviBloccoResult As Boolean)
+            MyBase.New()
+            Me.RiceviBloccoResult = RiceviBloccoResult
+        End Sub
+    End Class
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"), _
+     System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced), _
      System.ServiceModel.MessageContractAttribute(WrapperName:="GetBlocco", WrapperNamespace:="http://tempuri.org/", IsWrapped:=True)> _
     Partial Public Class GetBloccoRequest
 
@@ -80,6 +99,26 @@ Namespace WsScambio
             Me.token = token
             Me.nome = nome
             Me.numero = numero
+        End Sub
+    End Class
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"), _
+     System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced), _
+     System.ServiceModel.MessageContractAttribute(WrapperName:="GetBloccoResponse", WrapperNamespace:="http://tempuri.org/", IsWrapped:=True)> _
+    Partial Public Class GetBloccoResponse
+
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)> _
+        <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> _
+        Public GetBloccoResult() As Byte
+
+        Public Sub New()
+            MyBase.New()
+        End Sub
+
+        Public Sub New(ByVal GetBloccoResult() As Byte)
+            MyBase.New()
+            Me.GetBloccoResult = GetBloccoResult
         End Sub
     End Class
 
@@ -240,6 +279,27 @@ Namespace WsScambio
      System.Xml.Serialization.XmlIncludeAttribute(GetType(ImageSource))> _
     Partial Public MustInherit Class Freezable
         Inherits OggettiCondivisi.WsScambio.DependencyObject
+
+    End Class
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0"), _
+     System.SerializableAttribute(), _
+     System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.ComponentModel.DesignerCategoryAttribute("code"), _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://tempuri.org/"), _
+     System.Xml.Serialization.XmlIncludeAttribute(GetType(ImageSource))> _
+    Partial Public MustInherit Class Animatable
+        Inherits OggettiCondivisi.WsScambio.Freezable
+
+    End Class
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0"), _
+     System.SerializableAttribute(), _
+     System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.ComponentModel.DesignerCategoryAttribute("code"), _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://tempuri.org/")> _
+    Partial Public MustInherit Class ImageSource
+        Inherits OggettiCondivisi.WsScambio.Animatable
 
     End Class
 

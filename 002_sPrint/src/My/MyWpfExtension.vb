@@ -64,8 +64,7 @@ Namespace My
         End Property
 
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never), _
-         Global.System.Runtime.CompilerServices.CompilerGenerated(), _
-         Global.Microsoft.VisualBasic.MyGroupCollection("System.Windows.Window", "Create__Instance__", "Dispose__Instance__", "My.MyWpfExtenstionModule.Windows")> _
+         Global.System.Runtime.CompilerServices.CompilerGenerated()> _
         Partial Friend NotInheritable Class MyWindows
             ''' <summary>
             ''' Returns the cached instance when there is one; only a Nothing field leads to New T.
@@ -99,7 +98,7 @@ Namespace My
                 instance = Nothing
             End Sub
 
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ThreadStatic()> Private Shared s_WindowBeingCreated As Global.System.Collections.Hashtable
+            <Global.System.ThreadStatic()> Private Shared s_WindowBeingCreated As Global.System.Collections.Hashtable
 
             <Global.System.Diagnostics.DebuggerHidden()> _
             <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> _
@@ -149,7 +148,7 @@ Namespace My
             ''' Public field: writing it directly skips the Nothing-only check in the setter, and
             ''' the getter returns whatever it holds.
             ''' </summary>
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_Agreement As Agreement
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_Agreement As Agreement
             <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
             Public Property FinestraFineInvio() As FinestraFineInvio
                 <Global.System.Diagnostics.DebuggerHidden()> Get
@@ -164,7 +163,7 @@ Namespace My
                     Dispose__Instance__(m_FinestraFineInvio)
                 End Set
             End Property
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraFineInvio As FinestraFineInvio
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraFineInvio As FinestraFineInvio
             <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
             Public Property FinestraInizio() As FinestraInizio
                 <Global.System.Diagnostics.DebuggerHidden()> Get
@@ -179,7 +178,7 @@ Namespace My
                     Dispose__Instance__(m_FinestraInizio)
                 End Set
             End Property
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraInizio As FinestraInizio
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraInizio As FinestraInizio
             <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
             Public Property FinestraInvioRemoto() As FinestraInvioRemoto
                 <Global.System.Diagnostics.DebuggerHidden()> Get
@@ -194,7 +193,7 @@ Namespace My
                     Dispose__Instance__(m_FinestraInvioRemoto)
                 End Set
             End Property
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraInvioRemoto As FinestraInvioRemoto
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraInvioRemoto As FinestraInvioRemoto
             <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
             Public Property FinestraProgresso() As FinestraProgresso
                 <Global.System.Diagnostics.DebuggerHidden()> Get
@@ -209,7 +208,7 @@ Namespace My
                     Dispose__Instance__(m_FinestraProgresso)
                 End Set
             End Property
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraProgresso As FinestraProgresso
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_FinestraProgresso As FinestraProgresso
             <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
             Public Property MainWindow() As MainWindow
                 <Global.System.Diagnostics.DebuggerHidden()> Get
@@ -224,7 +223,7 @@ Namespace My
                     Dispose__Instance__(m_MainWindow)
                 End Set
             End Property
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_MainWindow As MainWindow
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_MainWindow As MainWindow
             <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
             Public Property SelezioneCentro() As SelezioneCentro
                 <Global.System.Diagnostics.DebuggerHidden()> Get
@@ -239,7 +238,7 @@ Namespace My
                     Dispose__Instance__(m_SelezioneCentro)
                 End Set
             End Property
-            <Global.System.Diagnostics.DebuggerHidden(), Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_SelezioneCentro As SelezioneCentro
+            <Global.System.ComponentModel.EditorBrowsable(Global.System.ComponentModel.EditorBrowsableState.Never)> Public m_SelezioneCentro As SelezioneCentro
         End Class
     End Module
 End Namespace

@@ -1,0 +1,68 @@
+Imports BitMiracle.LibTiff.Classic
+
+''' <summary>
+''' L1: FileDaStampare on files made by the tests.
+''' </summary>
+Public Class AnalisiFileTests
+
+    <Fact>
+    Public Sub PdfA3DaSizeInMmAndPages()
+        Dim f = Analizza(ScriviPdf("tavola.pdf", 842, 1191, 3, "Acrobat"))
+        Assert.Equal("tavola.pdf", f.NomeFile)
+        Assert.Equal("297x420", f.Formato)
+        Assert.Equal("3", f.Pagine)
+        Assert.Equal(0, f.Problemi)
+        Assert.True(String.IsNullOrEmpty(f.Alert))
+    End Sub
+
+    <Fact>
+    Public Sub PdfFromPdfplotIsWarned()
+        Dim f = Analizza(ScriviPdf("dwg.pdf", 842, 1191, 1, "pdfplot 9.0"))
+        Assert.Equal(1, f.Problemi)
+        Assert.Contains("DwgToPdf", f.Alert)
+    End Sub
+
+    <Fact>
+    Public Sub PdfTooLargeOnBothSidesIsNotPrintable()
+        Dim f = Analizza(ScriviPdf("enorme.pdf", 2700, 2700, 1, "Acrobat"))
+        Assert.Equal("952x952", f.Formato)
+        Assert.Equal(2, f.Problemi)
+        Assert.Contains("eccedono il valore massimo", f.Alert)
+    End Sub
+
+    <Fact>
+    Public Sub TiffLzwInInchesAt300DpiHasNoWarning()
+        Dim f = Analizza(ScriviTiff("pianta.tif", 1200, 1800, 300, ResUnit.INCH, Compression.LZW))
+        Assert.Equal("102x152", f.Formato)
+        Assert.Equal("1", f.Pagine)
+        Assert.Equal(0, f.Problemi)
+        Assert.True(String.IsNullOrEmpty(f.Alert))
+    End Sub
+
+    <Fact>
+    Public Sub TiffWithoutLzwIsNotPrintable()
+        Dim f = Analizza(ScriviTiff("grezzo.tif", 600, 600, 300, ResUnit.INCH, Compression.NONE))
+        Assert.Equal(2, f.Problemi)
+        Assert.Contains("compressione LZW", f.Alert)
+    End Sub
+
+    <Fact>
+    Public Sub TiffInCentimetresIsWarnedAndItsResolutionTripled()
+        ' 100 pixels per cm count as 300 dpi, so 600 pixels are 600 / 300 * 25.4 mm.
+        Dim f = Analizza(ScriviTiff("cm.tif", 600, 1200, 100, ResUnit.CENTIMETER, Compression.LZW))
+        Assert.Equal("51x102", f.Formato)
+        Assert.Equal(1, f.Problemi)
+        Assert.Contains("punti per pollice", f.Alert)
+        Assert.DoesNotContain("risoluzione pari", f.Alert)
+    End Sub
+
+    <Theory>
+    <InlineData(100, 1, "inferiore a 150")>
+    <InlineData(500, 1, "superiore a 400")>
+    <InlineData(700, 2, "superiore a 600")>
+    Public Sub TiffResolutionThresholds(dpi As Integer, problemi As Integer, avviso As String)
+        Dim f = Analizza(ScriviTiff("dpi.tif", 700, 700, dpi, ResUnit.INCH, Compression.LZW))
+        Assert.Equal(problemi, f.Problemi)
+        Assert.Contains(avviso, f.Alert)
+    End Sub
+End Class
