@@ -65,4 +65,36 @@ Public Class AnalisiFileTests
         Assert.Equal(problemi, f.Problemi)
         Assert.Contains(avviso, f.Alert)
     End Sub
+
+    <Fact>
+    Public Sub JpgInSrgbGetsItsSizeFromPixelsAndDpi()
+        Dim f = Analizza(ScriviJpg("foto.jpg", 1200, 1800, 300, 1))
+        Assert.Equal("102x152", f.Formato)
+        Assert.Equal("ND", f.Pagine)
+        Assert.Equal(0, f.Problemi)
+        Assert.True(String.IsNullOrEmpty(f.Alert))
+    End Sub
+
+    <Fact>
+    Public Sub JpgWithoutAnRgbColourSpaceIsWarned()
+        Dim f = Analizza(ScriviJpg("cmyk.jpg", 1200, 1800, 300, Nothing))
+        Assert.Equal("102x152", f.Formato)
+        Assert.Equal(1, f.Problemi)
+        Assert.Contains("CMYK", f.Alert)
+    End Sub
+
+    <Fact>
+    Public Sub PltSizesComeFromThePjlLines()
+        Dim f = Analizza(ScriviPlt("tavola.plt", 23835, 33710))
+        Assert.Equal("841x1189", f.Formato)
+        Assert.Equal(0, f.Problemi)
+    End Sub
+
+    <Fact>
+    Public Sub PltTooLargeOnBothSidesIsNotPrintable()
+        Dim f = Analizza(ScriviPlt("enorme.prn", 30000, 30000))
+        Assert.Equal("1058x1058", f.Formato)
+        Assert.Equal(2, f.Problemi)
+        Assert.Contains("eccedono il valore massimo", f.Alert)
+    End Sub
 End Class

@@ -67,6 +67,47 @@ Public Module FileDiProva
     End Function
 
     ''' <summary>
+    ''' The segments of a JPEG that the analysis reads: the JFIF density in dpi, the EXIF colour
+    ''' space when given (1 is sRGB), and the frame size.
+    ''' </summary>
+    Public Function ScriviJpg(nome As String, larghezzaPx As Integer, altezzaPx As Integer, dpi As Integer, spazioColore As Integer?) As String
+        Dim dati As New List(Of Byte) From {&HFF, &HD8}
+        Dim segmento = Sub(marcatore As Byte, corpo As Byte())
+                           dati.AddRange({&HFF, marcatore, CByte((corpo.Length + 2) >> 8), CByte((corpo.Length + 2) And &HFF)})
+                           dati.AddRange(corpo)
+                       End Sub
+        Dim due = Function(v As Integer) New Byte() {CByte(v >> 8), CByte(v And &HFF)}
+        segmento(&HE0, Encoding.ASCII.GetBytes("JFIF" & vbNullChar).Concat(New Byte() {1, 1, 1}).Concat(due(dpi)).Concat(due(dpi)).Concat(New Byte() {0, 0}).ToArray())
+        If spazioColore.HasValue Then
+            ' A big-endian TIFF block: IFD0 points to the EXIF IFD at offset 26, which holds ColorSpace.
+            segmento(&HE1, Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar).Concat(New Byte() {
+                     &H4D, &H4D, 0, &H2A, 0, 0, 0, 8, 0, 1, &H87, &H69, 0, 4, 0, 0, 0, 1, 0, 0, 0, 26, 0, 0, 0, 0,
+                     0, 1, &HA0, &H1, 0, 3, 0, 0, 0, 1}).Concat(due(spazioColore.Value)).Concat(New Byte() {0, 0, 0, 0, 0, 0}).ToArray())
+        End If
+        segmento(&HC0, New Byte() {8}.Concat(due(altezzaPx)).Concat(due(larghezzaPx)).Concat(New Byte() {1, 1, &H11, 0}).ToArray())
+        dati.AddRange({&HFF, &HD9})
+        Dim percorso As String = Path.Combine(CartellaNuova(), nome)
+        File.WriteAllBytes(percorso, dati.ToArray())
+        Return percorso
+    End Function
+
+    ''' <summary>
+    ''' A plotter file: 24 header lines, then the PJL paper settings and some HP-GL.
+    ''' </summary>
+    Public Function ScriviPlt(nome As String, paperLength As Integer, paperWidth As Integer) As String
+        Dim righe As New List(Of String)
+        For i As Integer = 1 To 24
+            righe.Add("@PJL COMMENT riga " & i)
+        Next
+        righe.Add("@PJL SET PAPERLENGTH =" & paperLength)
+        righe.Add("@PJL SET PAPERWIDTH =" & paperWidth)
+        righe.Add("IN;SP1;PU0,0;PD1000,1000;")
+        Dim percorso As String = Path.Combine(CartellaNuova(), nome)
+        File.WriteAllLines(percorso, righe)
+        Return percorso
+    End Function
+
+    ''' <summary>
     ''' Analyses a file as MainWindow.AggiungiFile does.
     ''' </summary>
     Public Function Analizza(percorso As String) As FileDaStampare
