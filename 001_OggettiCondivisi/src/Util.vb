@@ -57,7 +57,7 @@ Public Class Util
     End Function
     Public Shared ReadOnly Property UrlEndPoint As String
         Get
-            Return "https://www.printexchange.example/scambio.asmx"
+            Return My.Settings.UrlEndPoint
         End Get
     End Property
     Public Shared ReadOnly Property CartellaInboundSito As String

@@ -47,6 +47,16 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://www.printexchange.example/scambio.asmx")>  _
+        Public ReadOnly Property UrlEndPoint() As String
+            Get
+                Return CType(Me("UrlEndPoint"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
          Global.System.Configuration.DefaultSettingValueAttribute("https://services.vallera.it:443/WebServiceSOAP/Generic.php")>  _
         Public ReadOnly Property OggettiCondivisi_it_vallera_services_ValleRaDiagnostic() As String
             Get
