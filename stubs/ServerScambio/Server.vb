@@ -32,10 +32,6 @@ Public Class Server
         t.Start()
     End Sub
 
-    Public Sub Ferma()
-        ascoltatore.Close()
-    End Sub
-
     Private Sub Ascolta()
         While ascoltatore.IsListening
             Dim contesto As HttpListenerContext
