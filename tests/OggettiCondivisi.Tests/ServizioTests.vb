@@ -15,8 +15,9 @@ Public Class ServerDiProva
     Public Sub New()
         Dim setup As String = Path.Combine(CartellaNuova(), "sprintsetup.msi")
         File.WriteAllText(setup, "setup")
-        Dim programma As String = Path.Combine(Path.GetDirectoryName(GetType(ServerScambio.Server).Assembly.Location), "ServerScambio.exe")
-        processo = Process.Start(New ProcessStartInfo("mono", $"""{programma}"" --porta 18095 --dati ""{CartellaDati}"" --pubblica ""{CartellaNuova()}"" --token {Token} --versione 4.1.0.0 --setup ""{setup}""") With {
+        ' The public folder is this assembly's, which holds a copy of sPrint's Profili.xml.
+        Dim cartella As String = AppDomain.CurrentDomain.BaseDirectory
+        processo = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(cartella, "ServerScambio.exe")}"" --porta 18095 --dati ""{CartellaDati}"" --pubblica ""{cartella}"" --token {Token} --versione 4.1.0.0 --setup ""{setup}""") With {
                                  .UseShellExecute = False, .RedirectStandardOutput = True})
         processo.StandardOutput.ReadLine()
         ' Mono's settings provider reads the config of the entry assembly, which a test run lacks: the
@@ -99,6 +100,21 @@ Public Class ServizioTests
         Assert.Null(Util.NuovaVersioneSprint(New Version(4, 1, 0, 0)))
         Assert.False(Util.EsisteNuovaVersioneSprint(New Version(5, 0, 0, 0)))
         Assert.Equal("http://127.0.0.1:18095/public/sprintsetup.msi", Util.UrlPubblicazioneSprint())
+    End Sub
+
+    <Fact>
+    Public Sub ProfilesAtUrlFileProfiliFitTheShortcutsMenusAndButtons()
+        Dim profili = XDocument.Load(Util.UrlFileProfili(Util.IdCentroFirenze)).Root.Elements("ProfiloStampa").ToList()
+        Dim nomi = profili.Select(Function(p) CStr(p.Element("Nome"))).ToList()
+        ' Ctrl+Q, Ctrl+W and Ctrl+E take the profiles 0, 1 and 3; the list's menu asks for the rest by name.
+        Assert.Equal({"80BNN", "80BZZ", "120Co"}, {nomi(0), nomi(1), nomi(3)})
+        Assert.Empty({"A4BNN", "A3BNN", "A4Col", "A3Col", "SemBN"}.Except(nomi))
+        For Each profilo In profili
+            Dim pulsante As New TipoPulsanteSprint(CStr(profilo.Element("PulsanteSprint")))
+            Assert.Contains(pulsante.Formato, {"G", "P"})
+            Assert.InRange(pulsante.NumeroMenu, 1, 11)
+            Assert.Contains(CStr(profilo.Element("Formato")), {"Grande", "Piccolo"})
+        Next
     End Sub
 
     <Fact>
