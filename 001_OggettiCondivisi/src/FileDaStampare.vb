@@ -390,10 +390,10 @@ Errore:
 
             TrovaDimensione(FileSel)
 
-            ' The page count is the number of values in PAGENUMBER, or 1 when the tag is absent.
+            ' The page count is the total held in PAGENUMBER (its second value), or 1 when the tag is absent.
             tags = tif.GetField(TiffTag.PAGENUMBER)
             If Not IsNothing(tags) Then
-                _NumeroPagine = tags.Count
+                _NumeroPagine = tags(1).ToInt
             Else
                 _NumeroPagine = 1
             End If

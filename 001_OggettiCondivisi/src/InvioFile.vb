@@ -58,6 +58,7 @@ Public Class InvioFile
     Function invia(ByVal percorso As String, ByVal negozio As String) As Boolean
         Try
             errore = ""
+            Interrompi = False
             If My.Computer.FileSystem.FileExists(percorso) Then
                 file = New IO.FileStream(percorso, IO.FileMode.Open)
                 Dim dimBlocco, dimFile, SoloLettureInt, letture, dimLetture As Long

@@ -40,6 +40,12 @@ Public Class AnalisiFileTests
     End Sub
 
     <Fact>
+    Public Sub TiffPagesAreTheTotalInPageNumber()
+        Dim f = Analizza(ScriviTiff("tavole.tif", 300, 300, 300, ResUnit.INCH, Compression.LZW, 3))
+        Assert.Equal("3", f.Pagine)
+    End Sub
+
+    <Fact>
     Public Sub TiffWithoutLzwIsNotPrintable()
         Dim f = Analizza(ScriviTiff("grezzo.tif", 600, 600, 300, ResUnit.INCH, Compression.NONE))
         Assert.Equal(2, f.Problemi)

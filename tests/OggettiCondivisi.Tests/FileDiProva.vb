@@ -42,25 +42,29 @@ Public Module FileDiProva
     End Function
 
     ''' <summary>
-    ''' A one-page grey TIFF written by LibTiff.
+    ''' A grey TIFF written by LibTiff; with more than one page, each page carries PAGENUMBER.
     ''' </summary>
-    Public Function ScriviTiff(nome As String, larghezzaPx As Integer, altezzaPx As Integer, risoluzione As Double, unita As ResUnit, compressione As Compression) As String
+    Public Function ScriviTiff(nome As String, larghezzaPx As Integer, altezzaPx As Integer, risoluzione As Double, unita As ResUnit, compressione As Compression, Optional pagine As Integer = 1) As String
         Dim percorso As String = Path.Combine(CartellaNuova(), nome)
         Using tif As Tiff = Tiff.Open(percorso, "w")
-            tif.SetField(TiffTag.IMAGEWIDTH, larghezzaPx)
-            tif.SetField(TiffTag.IMAGELENGTH, altezzaPx)
-            tif.SetField(TiffTag.SAMPLESPERPIXEL, 1)
-            tif.SetField(TiffTag.BITSPERSAMPLE, 8)
-            tif.SetField(TiffTag.PHOTOMETRIC, Photometric.MINISBLACK)
-            tif.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG)
-            tif.SetField(TiffTag.ROWSPERSTRIP, altezzaPx)
-            tif.SetField(TiffTag.COMPRESSION, compressione)
-            tif.SetField(TiffTag.XRESOLUTION, risoluzione)
-            tif.SetField(TiffTag.YRESOLUTION, risoluzione)
-            tif.SetField(TiffTag.RESOLUTIONUNIT, unita)
-            Dim riga(larghezzaPx - 1) As Byte
-            For r As Integer = 0 To altezzaPx - 1
-                tif.WriteScanline(riga, r)
+            For pagina As Integer = 0 To pagine - 1
+                If pagine > 1 Then tif.SetField(TiffTag.PAGENUMBER, pagina, pagine)
+                tif.SetField(TiffTag.IMAGEWIDTH, larghezzaPx)
+                tif.SetField(TiffTag.IMAGELENGTH, altezzaPx)
+                tif.SetField(TiffTag.SAMPLESPERPIXEL, 1)
+                tif.SetField(TiffTag.BITSPERSAMPLE, 8)
+                tif.SetField(TiffTag.PHOTOMETRIC, Photometric.MINISBLACK)
+                tif.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG)
+                tif.SetField(TiffTag.ROWSPERSTRIP, altezzaPx)
+                tif.SetField(TiffTag.COMPRESSION, compressione)
+                tif.SetField(TiffTag.XRESOLUTION, risoluzione)
+                tif.SetField(TiffTag.YRESOLUTION, risoluzione)
+                tif.SetField(TiffTag.RESOLUTIONUNIT, unita)
+                Dim riga(larghezzaPx - 1) As Byte
+                For r As Integer = 0 To altezzaPx - 1
+                    tif.WriteScanline(riga, r)
+                Next
+                tif.WriteDirectory()
             Next
         End Using
         Return percorso

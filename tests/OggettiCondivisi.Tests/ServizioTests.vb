@@ -68,6 +68,17 @@ Public Class ServizioTests
     End Sub
 
     <Fact>
+    Public Sub SendAfterACancelledOneArrives()
+        Dim percorso As String = Path.Combine(CartellaNuova(), "dopo annullato.pdf")
+        File.WriteAllText(percorso, "contenuto")
+        Dim invio As New InvioFile With {.Interrompi = True}
+        Assert.True(invio.invia(percorso, "RM01"), invio.errore)
+        Dim arrivo As String = CartellaNuova()
+        Assert.True(New InvioFile().Ricevi(ServerDiProva.Token, "RM01", arrivo, True, False))
+        Assert.Equal("contenuto", File.ReadAllText(Path.Combine(arrivo, "dopo annullato.pdf")))
+    End Sub
+
+    <Fact>
     Public Sub WrongTokenIsRefusedAndNothingIsSent()
         Dim percorso As String = Path.Combine(CartellaNuova(), "rifiutato.pdf")
         File.WriteAllText(percorso, "contenuto")
