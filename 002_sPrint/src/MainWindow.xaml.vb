@@ -228,6 +228,7 @@ Partial Public Class MainWindow
             Else
                 'file esterno non caricato. cerco FileConfigurato o interno
                 Dim ProfiliDaCaricare As System.Array = Nothing
+                If File.Exists(My.Settings.PercorsoFileProfili) Then ProfiliDaCaricare = File.ReadAllBytes(My.Settings.PercorsoFileProfili)
                 If ProfiliDaCaricare Is Nothing Then
                     Dim confcentro As String = CentroSelezionato.FileProfiloAssociato
                     Select Case confcentro
@@ -972,8 +973,8 @@ FineControlloProfili:
             Step1 = "serializzazione"
             Dim serializer As New XmlSerializer(GetType(List(Of String)))
             Dim CartellaUtenti As String
-            If My.Settings.AbilitaCartellaNomeClienti And Directory.Exists(My.Settings.CartellaDrop.ToString) Then
-                CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Settings.CartellaDrop.ToString)
+            If My.Settings.AbilitaCartellaNomeClienti And Directory.Exists(My.Settings.CartellaNomeClienti.ToString) Then
+                CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Settings.CartellaNomeClienti.ToString)
             Else
                 CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
             End If
@@ -1402,8 +1403,8 @@ FineControlloProfili:
             NomiClienti.Clear()
             Dim CartellaUtenti As String
             Try
-                If My.Settings.AbilitaCartellaNomeClienti And Directory.Exists(My.Settings.CartellaDrop.ToString) Then
-                    CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Settings.CartellaDrop.ToString)
+                If My.Settings.AbilitaCartellaNomeClienti And Directory.Exists(My.Settings.CartellaNomeClienti.ToString) Then
+                    CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Settings.CartellaNomeClienti.ToString)
                 Else
                     CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
                 End If
