@@ -248,8 +248,10 @@ Public Class FileDaStampare
         End If
 
         ' This skips the handler, which otherwise marks the format as "ND".
+        Testo.Close
         Exit Sub
 Errore:
+        If Not Testo Is Nothing Then Testo.Close
 
         _Formato = "ND"
 
@@ -336,7 +338,7 @@ Errore:
     Sub CaricaTifMemomria(FileSel)
 
         Dim tags() As FieldValue
-        Dim Soglia, Fattore As Long
+        Dim Soglia As Long, Fattore As Double
         Dim Soglia1, Soglia2, Soglia3 As Integer
         Dim Unita As Boolean
         Unita = True
@@ -347,13 +349,13 @@ Errore:
 
         Using tif As BitMiracle.LibTiff.Classic.Tiff = BitMiracle.LibTiff.Classic.Tiff.Open(FileSel, "r")
             tags = tif.GetField(TiffTag.RESOLUTIONUNIT) 'legge l'unità delle risoluzioni
-            ' Only a unit whose text starts with "I" is treated as inches. Any other unit
-            ' multiplies the resolution by 3 and raises the units warning below.
+            ' Only a unit whose text starts with "I" is treated as inches. Any other unit is taken
+            ' as centimetres: the resolution is multiplied by 2.54 and the units warning is raised below.
             If Left(tags(0).ToString, 1) = "I" Then
                 Fattore = 1
             Else
                 Unita = False
-                Fattore = 3
+                Fattore = 2.54
             End If
             tags = tif.GetField(TiffTag.XRESOLUTION)
             RisX = tags(0).ToDouble * Fattore
@@ -534,10 +536,11 @@ Errore:
             Case "te", "KB"
                 SforaDim = False
             Case "MB"
-                ' Only the first three characters of the size text are read as a number. If they
-                ' do not convert, the error handler clears the flag. A zero width or height makes
-                ' the ratio infinite, so the flag is set.
-                If CInt(Left(_Dimensione, 3)) / Altezza / Larghezza / 10000 > Soglia Then
+                ' Only the first three characters of the size text are read as a number, and the
+                ' flag is set above Soglia MB per 10000 mm² of page. If they do not convert, the
+                ' error handler clears the flag. A zero width or height makes the ratio infinite,
+                ' so the flag is set.
+                If CInt(Left(_Dimensione, 3)) / Altezza / Larghezza * 10000 > Soglia Then
                     SforaDim = True
                 Else
                     SforaDim = False

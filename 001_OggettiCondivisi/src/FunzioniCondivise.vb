@@ -214,7 +214,7 @@ Public Module FunzioniCondivise
         Dim PosizStartDate As Integer = InStr(1, FileI, DivisoreUtenteFile)
         'TROVO LA POSIZIONE DI INIZIO TESTO TRA LA PRIMA  OCCORRENZA DELLA STRINGA PUNTI
         Dim PosizEndDate As Integer = InStr(1, FileI, DivisoreUtenteFile) + Len(DivisoreUtenteFile) - 1
-        If PosizStartLInk = 0 Or PosizEndStartLInk = 0 Or PosizStartDate = 0 Or PosizEndDate = 0 Then
+        If PosizStartLInk < 0 Or PosizEndStartLInk = 0 Or PosizStartDate < PosizEndStartLInk Or PosizEndDate = 0 Then
             Return FileI
         Else
             ' The text between "§1§" and "§2§" is returned. Example: "Prof§1§Rossi§2§tav.pdf"

@@ -60,7 +60,7 @@ Public Class InvioFile
             errore = ""
             Interrompi = False
             If My.Computer.FileSystem.FileExists(percorso) Then
-                file = New IO.FileStream(percorso, IO.FileMode.Open)
+                file = New IO.FileStream(percorso, IO.FileMode.Open, IO.FileAccess.Read)
                 Dim dimBlocco, dimFile, SoloLettureInt, letture, dimLetture As Long
                 dimBlocco = ws.GetDimensioneBlocco(token)
 

@@ -22,12 +22,7 @@ Public Class Util
                     ' A part that is not a number or is negative throws and lands in the
                     ' Catch.
                     Dim ver As New Version(splittata(0), splittata(1), splittata(2), splittata(3))
-                    If ver.Major > VersioneAttuale.Major Or
-                        (ver.Major = VersioneAttuale.Major And
-                         ver.Minor > VersioneAttuale.Minor) Or
-                        (ver.Major = VersioneAttuale.Major And
-                         ver.Minor = VersioneAttuale.Minor And
-                         ver.Revision > VersioneAttuale.Revision) Then
+                    If ver > VersioneAttuale Then
                         Return ver
                     End If
                 End If

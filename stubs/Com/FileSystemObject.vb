@@ -37,5 +37,9 @@ Namespace Scripting
         Public Sub SkipLine()
             ReadLine()
         End Sub
+
+        Public Sub Close()
+            lettore.Close()
+        End Sub
     End Class
 End Namespace

@@ -53,10 +53,10 @@ Public Class AnalisiFileTests
     End Sub
 
     <Fact>
-    Public Sub TiffInCentimetresIsWarnedAndItsResolutionTripled()
-        ' 100 pixels per cm count as 300 dpi, so 600 pixels are 600 / 300 * 25.4 mm.
+    Public Sub TiffInCentimetresIsWarnedAndItsResolutionTakenInInches()
+        ' 100 pixels per cm are 254 dpi, so 600 pixels are 60 mm.
         Dim f = Analizza(ScriviTiff("cm.tif", 600, 1200, 100, ResUnit.CENTIMETER, Compression.LZW))
-        Assert.Equal("51x102", f.Formato)
+        Assert.Equal("60x120", f.Formato)
         Assert.Equal(1, f.Problemi)
         Assert.Contains("punti per pollice", f.Alert)
         Assert.DoesNotContain("risoluzione pari", f.Alert)

@@ -86,6 +86,9 @@ Public Class RegoleTests
     Public Sub NomeClienteDaNomeFileTakesTheTextBetweenTheDividers()
         Assert.Equal("Rossi", FunzioniCondivise.NomeClienteDaNomeFile("Prof§1§Rossi§2§tav.pdf"))
         Assert.Equal("tav.pdf", FunzioniCondivise.NomeClienteDaNomeFile("tav.pdf"))
+        Assert.Equal("Rossi", FunzioniCondivise.NomeClienteDaNomeFile("§1§Rossi§2§tav.pdf"))
+        Assert.Equal("Rossi§2§tav.pdf", FunzioniCondivise.NomeClienteDaNomeFile("Rossi§2§tav.pdf"))
+        Assert.Equal("a§2§b§1§tav.pdf", FunzioniCondivise.NomeClienteDaNomeFile("a§2§b§1§tav.pdf"))
     End Sub
 
     <Fact>

@@ -17,7 +17,7 @@ Public Class ServerDiProva
         File.WriteAllText(setup, "setup")
         ' The public folder is this assembly's, which holds a copy of sPrint's Profili.xml.
         Dim cartella As String = AppDomain.CurrentDomain.BaseDirectory
-        processo = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(cartella, "ServerScambio.exe")}"" --porta 18095 --dati ""{CartellaDati}"" --pubblica ""{cartella}"" --token {Token} --versione 4.1.0.0 --setup ""{setup}""") With {
+        processo = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(cartella, "ServerScambio.exe")}"" --porta 18095 --dati ""{CartellaDati}"" --pubblica ""{cartella}"" --token {Token} --versione 4.1.2.1 --setup ""{setup}""") With {
                                  .UseShellExecute = False, .RedirectStandardOutput = True})
         processo.StandardOutput.ReadLine()
         ' Mono's settings provider reads the config of the entry assembly, which a test run lacks: the
@@ -79,6 +79,19 @@ Public Class ServizioTests
     End Sub
 
     <Fact>
+    Public Sub FileOpenForReadingElsewhereIsSent()
+        Dim percorso As String = Path.Combine(CartellaNuova(), "aperto.pdf")
+        File.WriteAllText(percorso, "contenuto")
+        Dim invio As New InvioFile
+        Using New FileStream(percorso, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Assert.True(invio.invia(percorso, "SI01"), invio.errore)
+        End Using
+        Dim arrivo As String = CartellaNuova()
+        Assert.True(New InvioFile().Ricevi(ServerDiProva.Token, "SI01", arrivo, True, False))
+        Assert.Equal("contenuto", File.ReadAllText(Path.Combine(arrivo, "aperto.pdf")))
+    End Sub
+
+    <Fact>
     Public Sub WrongTokenIsRefusedAndNothingIsSent()
         Dim percorso As String = Path.Combine(CartellaNuova(), "rifiutato.pdf")
         File.WriteAllText(percorso, "contenuto")
@@ -107,8 +120,10 @@ Public Class ServizioTests
 
     <Fact>
     Public Sub NuovaVersioneSprintOnlyWhenThePublishedOneIsNewer()
-        Assert.Equal(New Version(4, 1, 0, 0), Util.NuovaVersioneSprint(New Version(4, 0, 9, 0)))
-        Assert.Null(Util.NuovaVersioneSprint(New Version(4, 1, 0, 0)))
+        Assert.Equal(New Version(4, 1, 2, 1), Util.NuovaVersioneSprint(New Version(4, 0, 9, 0)))
+        Assert.Equal(New Version(4, 1, 2, 1), Util.NuovaVersioneSprint(New Version(4, 1, 1, 5)))
+        Assert.Null(Util.NuovaVersioneSprint(New Version(4, 1, 2, 1)))
+        Assert.Null(Util.NuovaVersioneSprint(New Version(4, 1, 3, 0)))
         Assert.False(Util.EsisteNuovaVersioneSprint(New Version(5, 0, 0, 0)))
         Assert.Equal("http://127.0.0.1:18095/public/sprintsetup.msi", Util.UrlPubblicazioneSprint())
     End Sub
@@ -147,6 +162,6 @@ Public Class ServizioTests
             client.VersioneAttualeSprintAsync()
             Assert.True(fatto.Wait(10000))
         End Using
-        Assert.Equal("4.1.0.0", risposta)
+        Assert.Equal("4.1.2.1", risposta)
     End Sub
 End Class
