@@ -239,6 +239,7 @@ Partial Public Class MainWindow
                         Case "Else"
                             ProfiliDaCaricare = My.Resources.Profili
                         Case Else
+                            ProfiliDaCaricare = My.Resources.Profili
                     End Select
                     ButtonAltriProfili.ToolTip = "Origine profili: risorsa interna"
                 Else
@@ -941,6 +942,12 @@ FineControlloProfili:
         Dim Step1 As String = "INIZIO"
         Try
             ScriviLog("Click bottone invio cliente")
+            'se la creazione precedente è ancora in corso i file restano in lista
+            If ZipFileEInviaAHFBGW1.IsBusy Then
+                ScriviLog("Invio processo remoto di creazione ValleRa, ma sistema occupato")
+                MsgBox("Attendere la conclusione dell'eleaborazione")
+                Exit Sub
+            End If
             While Directory.Exists(My.Settings.CartellaDrop.ToString) = False
                 'la cartella drop non è stata ancora inserita.
                 ScriviLog("Non esiste cartella drop")
@@ -951,7 +958,10 @@ FineControlloProfili:
             ScriviLog("Cartella drop esiste")
             'deve esistere il nome cliente altrimenti non posso procedere con l'invio
             NomeSelezionato = ListaNomiClienti.Text
-            If String.IsNullOrEmpty(NomeSelezionato) Then ScriviLog("nome selezionato vuoto")
+            If String.IsNullOrEmpty(NomeSelezionato) Then
+                ScriviLog("nome selezionato vuoto")
+                Exit Sub
+            End If
 
             ScriviLog("Invio in stampa, nome selezionato " & NomeSelezionato)
 
@@ -1320,6 +1330,7 @@ FineControlloProfili:
                                                         "File ValleRa Completato")
             ZipFileEInviaAHFBGW1.ReportProgress(100)
             'allo scadere del timer cancello il messaggio
+            RemoveHandler _timer.Elapsed, AddressOf Me.Handler
             AddHandler _timer.Elapsed, AddressOf Me.Handler
             _timer.Enabled = True
 
@@ -1410,9 +1421,9 @@ FineControlloProfili:
                 End If
                 If File.Exists(CartellaUtenti & "NomeUtenti.tmp") Then
                     Dim serializer As New XmlSerializer(GetType(List(Of String)))
-                    Dim fstream As New StreamReader(CartellaUtenti & "NomeUtenti.tmp")
-                    NomiClienti.AddRange(serializer.Deserialize(fstream))
-                    fstream.Close()
+                    Using fstream As New StreamReader(CartellaUtenti & "NomeUtenti.tmp")
+                        NomiClienti.AddRange(serializer.Deserialize(fstream))
+                    End Using
                 End If
             Catch ex As Exception
                 MessageBox.Show("Errore caricamento storico nome cliente: " & ex.Message, "Errore non bloccante", MessageBoxButton.OK, MessageBoxImage.Warning)
@@ -1654,14 +1665,16 @@ MostraSintesi:
     Private Sub ButtonAltriProfili_Click(sender As Object, e As RoutedEventArgs) Handles ButtonAltriProfili.Click
         Try
             Dim Psw As String = InputBox("Inserire la password per attivare i profili di stampa avanzati")
-            If Psw = "1234" Or Psw = "Qwerty" Then
-                If Psw = "Qwerty" Then
+            'le password sono confrontate tramite la loro impronta SHA-256, conservata nelle impostazioni
+            Dim Impronta As String = BitConverter.ToString(System.Security.Cryptography.SHA256.Create.ComputeHash(System.Text.Encoding.UTF8.GetBytes(Psw))).Replace("-", "")
+            If Impronta = My.Settings.ImprontaPswAvanzato Or Impronta = My.Settings.ImprontaPswValleRa Then
+                If Impronta = My.Settings.ImprontaPswValleRa Then
                     My.Settings.UtenteValleRa = True
                     My.Settings.Save()
                     LivelloUtente = LivelliUtente.ValleRa
                     ChkUtenteValleRa.IsChecked = True
                     AbilitaFunzioniPerUtente()
-                    MsgBox("Profilo utente ValleRa inserito. Si ricorda che la psw da fornire al cliente per passare a utente avanzatonon è quella appena inserita, bensì: 1234")
+                    MsgBox("Profilo utente ValleRa inserito. Si ricorda che la psw da fornire al cliente per passare a utente avanzatonon è quella appena inserita, bensì quella per utente avanzato")
                 Else
                     LivelloUtente = LivelliUtente.Avanzato
                     AbilitaFunzioniPerUtente()
@@ -1804,7 +1817,7 @@ MostraSintesi:
     Private Sub ModuloInvio_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles ModuloInvio.DoWork
         InizioInvio = Now
         If invio.invia(FileDaInviare, CentroSelezionato.Codice) Then
-            FinestraDiProgresso.BarraFinestraProgresso.Value = 100
+            ModuloInvio.ReportProgress(100)
         Else
             MessageBox.Show("Terminato con errore """ & invio.errore & """")
         End If

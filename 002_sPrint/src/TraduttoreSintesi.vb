@@ -22,7 +22,7 @@ Public Class TraduttoreSintesi
 
             ' Matching is exact: only "Grande" and "Piccolo" are counted by machine, and anything
             ' else counts as undefined.
-            Select Case item(i).macchina
+            Select Case item.macchina
                 Case "Grande"
                     TotaliGrande += 1
                 Case "Piccolo"

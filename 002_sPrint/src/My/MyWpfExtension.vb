@@ -74,20 +74,23 @@ Namespace My
             <Global.System.Diagnostics.DebuggerHidden()> Private Shared Function Create__Instance__(Of T As {New, Global.System.Windows.Window})(ByVal instance As T) As T
                 If instance Is Nothing Then
                     If (s_WindowBeingCreated IsNot Nothing) Then
-                        ' A type already in this thread's table means a creation of T was recorded
-                        ' earlier. A constructor of T that reads its own My.Windows property lands
-                        ' here, and throwing stops New T from recursing without end.
+                        ' A type already in this thread's table means a creation of T is under way.
+                        ' A constructor of T that reads its own My.Windows property lands here, and
+                        ' throwing stops New T from recursing without end.
                         If s_WindowBeingCreated.ContainsKey(GetType(T)) Then
                             Throw New Global.System.InvalidOperationException("The window cannot be accessed via My.Windows from the Window constructor.")
                         End If
                     Else
                         s_WindowBeingCreated = New Global.System.Collections.Hashtable()
                     End If
-                    ' The type is recorded before New T runs so that a re-entrant call from T's
-                    ' constructor finds it. The check above keeps Hashtable.Add from meeting a
-                    ' duplicate key.
+                    ' The type is recorded while New T runs so that a re-entrant call from T's
+                    ' constructor finds it, and removed afterwards so that T can be created again.
                     s_WindowBeingCreated.Add(GetType(T), Nothing)
-                    Return New T()
+                    Try
+                        Return New T()
+                    Finally
+                        s_WindowBeingCreated.Remove(GetType(T))
+                    End Try
                 Else
                     Return instance
                 End If

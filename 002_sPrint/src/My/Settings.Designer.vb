@@ -163,6 +163,24 @@ Namespace My
                 Me("UpgradeRequired") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("03AC674216F3E15C761EE1A5E255F067953623C8B388B4459E13F978D7C846F4")>  _
+        Public ReadOnly Property ImprontaPswAvanzato() As String
+            Get
+                Return CType(Me("ImprontaPswAvanzato"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("73D5B2F4BA82D59C723C16A909524559D8F31E33C5D8FDCFC57065DCA5C9F189")>  _
+        Public ReadOnly Property ImprontaPswValleRa() As String
+            Get
+                Return CType(Me("ImprontaPswValleRa"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
