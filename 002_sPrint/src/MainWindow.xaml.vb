@@ -1064,19 +1064,14 @@ FineControlloProfili:
 
             Step1 = "Preparazione zip"
             'zippo in background
-            If ZipFileEInviaAHFBGW1.IsBusy <> True Then
-                'invio i dati al processo remoto
-                ZipFileEInviaAHFBGW1.RunWorkerAsync(DettagliFileProntiStampa)
-                ScriviLog("Invio processo remoto di creazione ValleRa")
-                SvuotaFileLista() 'dopo aver inviato il processo remoto svuoto la lista
-                FinestraDiProgresso.Title = "Generazione file ValleRa"
-                FinestraDiProgresso.TestoPrincipale.Text = "Attendere la conclusione del processo prima di rimuovere eventuali memorie USB"
-                FinestraDiProgresso.ButtonAnnulla.Visibility = Windows.Visibility.Hidden 'non serve annullare lnvio!!!
-            Else
-                ScriviLog("Invio processo remoto di creazione ValleRa, ma sistema occupato")
-                MsgBox("Attendere la conclusione dell'eleaborazione")
-                Exit Sub
-            End If
+            'il processo non è occupato: lo verifica l'inizio del metodo
+            'invio i dati al processo remoto
+            ZipFileEInviaAHFBGW1.RunWorkerAsync(DettagliFileProntiStampa)
+            ScriviLog("Invio processo remoto di creazione ValleRa")
+            SvuotaFileLista() 'dopo aver inviato il processo remoto svuoto la lista
+            FinestraDiProgresso.Title = "Generazione file ValleRa"
+            FinestraDiProgresso.TestoPrincipale.Text = "Attendere la conclusione del processo prima di rimuovere eventuali memorie USB"
+            FinestraDiProgresso.ButtonAnnulla.Visibility = Windows.Visibility.Hidden 'non serve annullare lnvio!!!
 
             Step1 = "FINE"
 
