@@ -458,7 +458,7 @@ Errore:
         On Error GoTo Errore
         Dim RisoluzioneX, RisoluzioneY As String
         Dim Larg, Alti As String
-        Dim image, size As String
+        Dim size As String
 
         Dim sFileName As String
         Dim sFilePath As String
@@ -477,13 +477,13 @@ Errore:
             size = sh.GetDetailsOf(ns, 162)
             ' The first character of the detail text is dropped and the unit suffix removed before
             ' the numeric conversion.
-            image = Replace(Right(size, Len(size) - 1), " pixels", "")
+            Larg = Replace(Right(size, Len(size) - 1), " pixels", "")
 
             size = sh.GetDetailsOf(ns, 163)
             RisoluzioneX = Replace(Right(size, Len(size) - 1), " dpi", "")
             ' Pixels divided by dpi, times 25.4, gives mm. For example, 3000 px at 300 dpi is 254
             ' mm.
-            Larghezza = (CInt(image) / CInt(RisoluzioneX)) * 2.54 * 10
+            Larghezza = (CInt(Larg) / CInt(RisoluzioneX)) * 2.54 * 10
 
             size = sh.GetDetailsOf(ns, 164)
             Alti = Replace(Right(size, Len(size) - 1), " pixels", "")

@@ -207,19 +207,19 @@ Public Module FunzioniCondivise
         DettagliCentroStampa.ID = 0
     End Sub
     Public Function NomeClienteDaNomeFile(FileI As String) As String
-        Dim PosizStartLInk As Integer = InStr(1, FileI, DivisoreProfiloUtente) - 1
-        'TROVO LA POSIZIONE DI INIZIO TESTO TRA LA PRIMA E LA SECONDA OCCORRENZA DEL TESTO_LINK
-        Dim PosizEndStartLInk As Integer = InStr(1, FileI, DivisoreProfiloUtente) + Len(DivisoreProfiloUtente)
-        'TROVO LA POSIZIONE DI INIZIO TESTO PRIMA DELLA PRIMA OCCORRENZA DELLA STRINGA PUNTI
-        Dim PosizStartDate As Integer = InStr(1, FileI, DivisoreUtenteFile)
-        'TROVO LA POSIZIONE DI INIZIO TESTO TRA LA PRIMA  OCCORRENZA DELLA STRINGA PUNTI
-        Dim PosizEndDate As Integer = InStr(1, FileI, DivisoreUtenteFile) + Len(DivisoreUtenteFile) - 1
-        If PosizStartLInk < 0 Or PosizEndStartLInk = 0 Or PosizStartDate < PosizEndStartLInk Or PosizEndDate = 0 Then
+        Dim PosizPrimaDivisoreProfilo As Integer = InStr(1, FileI, DivisoreProfiloUtente) - 1
+        'TROVO LA POSIZIONE DI INIZIO DEL NOME CLIENTE, DOPO IL DIVISORE PROFILO-UTENTE
+        Dim InizioNomeCliente As Integer = InStr(1, FileI, DivisoreProfiloUtente) + Len(DivisoreProfiloUtente)
+        'TROVO LA POSIZIONE DEL DIVISORE UTENTE-FILE, CHE CHIUDE IL NOME CLIENTE
+        Dim PosizDivisoreFile As Integer = InStr(1, FileI, DivisoreUtenteFile)
+        'TROVO LA POSIZIONE DELL'ULTIMO CARATTERE DEL DIVISORE UTENTE-FILE
+        Dim FineDivisoreFile As Integer = InStr(1, FileI, DivisoreUtenteFile) + Len(DivisoreUtenteFile) - 1
+        If PosizPrimaDivisoreProfilo < 0 Or InizioNomeCliente = 0 Or PosizDivisoreFile < InizioNomeCliente Or FineDivisoreFile = 0 Then
             Return FileI
         Else
             ' The text between "§1§" and "§2§" is returned. Example: "Prof§1§Rossi§2§tav.pdf"
             ' gives start 5+3=8 and "§2§" at 13, so Mid(FileI, 8, 5) = "Rossi".
-            Return Mid(FileI, PosizEndStartLInk, PosizStartDate - PosizEndStartLInk)
+            Return Mid(FileI, InizioNomeCliente, PosizDivisoreFile - InizioNomeCliente)
         End If
     End Function
 

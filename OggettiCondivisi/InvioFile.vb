@@ -61,11 +61,11 @@ Public Class InvioFile
             Interrompi = False
             If My.Computer.FileSystem.FileExists(percorso) Then
                 file = New IO.FileStream(percorso, IO.FileMode.Open, IO.FileAccess.Read)
-                Dim dimBlocco, dimFile, SoloLettureInt, letture, dimLetture As Long
+                Dim dimBlocco, dimFile, ByteDaInviare, letture, dimLetture As Long
                 dimBlocco = ws.GetDimensioneBlocco(token)
 
                 dimFile = file.Length
-                SoloLettureInt = dimFile
+                ByteDaInviare = dimFile
                 letture = 0
                 Dim cont As Integer = 0
                 ' Reused for every full block. Only the last, shorter block gets an array of
@@ -78,7 +78,7 @@ Public Class InvioFile
                 ' Stops when the service rejects a block, when Interrompi is set between blocks,
                 ' or when every byte has been sent. An empty file sends no block but still reaches
                 ' TermineInvio with size 0.
-                Do While risp And Not Interrompi And SoloLettureInt > 0
+                Do While risp And Not Interrompi And ByteDaInviare > 0
                     If dimBlocco > (dimFile - letture) Then
                         dimBlocco = dimFile - letture
                         Dim buffer(dimBlocco - 1) As Byte
@@ -93,13 +93,13 @@ Public Class InvioFile
                     ' = 40.
                     RaiseEvent Avanzamento(letture * 100 / dimFile)
                     cont += 1
-                    SoloLettureInt -= dimBlocco
+                    ByteDaInviare -= dimBlocco
                 Loop
                 file.Close()
                 ' Completion is declared only if every block was accepted and the whole length was
                 ' read. The remote side gets the bare file name, without the folder, and the total
                 ' size.
-                If risp And SoloLettureInt = 0 Then
+                If risp And ByteDaInviare = 0 Then
                     ws.TermineInvio(token, Idfile, My.Computer.FileSystem.GetFileInfo(percorso).Name, dimFile)
                     Return True
                 Else
@@ -143,44 +143,44 @@ Public Class InvioFile
         Dim file As WsScambio.FileDaStampare
         Dim stream As FileStream = Nothing
         Do While risp And Not Interrompi
-            Dim blocco As String
+            Dim FileTemporaneo As String
             ' Holds the current step and is quoted in error messages.
-            Dim inizio As String = "inizio"
+            Dim punto As String = "inizio"
             stato = "attesa"
             Try
                 Dim ciclo As Integer = 1
-                inizio = "ricevo coda web service"
+                punto = "ricevo coda web service"
                 Dim coda As WsScambio.FileDaStampare() = ws.CodaRicezione(token, negozio)
                 Debug.WriteLine("Coda ricezione: " & coda.Count.ToString & " elementi")
                 For Each file In coda
-                    inizio = "inizio del ciclo"
+                    punto = "inizio del ciclo"
                     If Not Interrompi Then
-                        blocco = ""
+                        FileTemporaneo = ""
                         Try
-                            inizio = "download di " & file.NomeFileOriginale
-                            Debug.WriteLine(inizio)
-                            stato = inizio
-                            inizio = "download di " & file.NomeFileOriginale & " valuta ultimoaggiornamento"
+                            punto = "download di " & file.NomeFileOriginale
+                            Debug.WriteLine(punto)
+                            stato = punto
+                            punto = "download di " & file.NomeFileOriginale & " valuta ultimoaggiornamento"
                             Dim ultimoaggiornamento = Now
-                            inizio = "download di " & file.NomeFileOriginale & " individua nome file temporaneo"
+                            punto = "download di " & file.NomeFileOriginale & " individua nome file temporaneo"
                             ' Temporary name is the current time as yyyyMMddHHmmss plus "_NN.tmp".
                             ' NN counts up from 00 until the name is free, so two downloads in the
                             ' same second do not clash.
-                            blocco = CartellaInbound & "\" & Now.Year.ToString & Now.Month.ToString("00") & Now.Day.ToString("00") & Now.Hour.ToString("00") & Now.Minute.ToString("00") & Now.Second.ToString("00")
+                            FileTemporaneo = CartellaInbound & "\" & Now.Year.ToString & Now.Month.ToString("00") & Now.Day.ToString("00") & Now.Hour.ToString("00") & Now.Minute.ToString("00") & Now.Second.ToString("00")
                             Dim op As Integer = 0
-                            Do While My.Computer.FileSystem.FileExists(blocco & "_" & op.ToString("00") & ".tmp")
+                            Do While My.Computer.FileSystem.FileExists(FileTemporaneo & "_" & op.ToString("00") & ".tmp")
                                 op += 1
                             Loop
-                            blocco &= "_" & op.ToString("00") & ".tmp"
-                            Debug.WriteLine("Nome file temp: """ & blocco & """")
-                            inizio = "download di " & file.NomeFileOriginale & " apre file stream"
+                            FileTemporaneo &= "_" & op.ToString("00") & ".tmp"
+                            Debug.WriteLine("Nome file temp: """ & FileTemporaneo & """")
+                            punto = "download di " & file.NomeFileOriginale & " apre file stream"
                             ' CreateNew throws if the file appeared after the check; the inner
                             ' handler then stops the receive.
-                            stream = New FileStream(blocco, FileMode.CreateNew)
-                            Debug.WriteLine("File temp: """ & blocco & """ aperto con successo")
+                            stream = New FileStream(FileTemporaneo, FileMode.CreateNew)
+                            Debug.WriteLine("File temp: """ & FileTemporaneo & """ aperto con successo")
                             Dim i As Integer = 0
                             Do While i < file.NumeroBlocchi And Not Interrompi
-                                inizio = "download di " & file.NomeFileOriginale & " ciclo " & i.ToString
+                                punto = "download di " & file.NomeFileOriginale & " ciclo " & i.ToString
                                 ' Status is refreshed at most once every
                                 ' SecondiPerAggiornamentoStatoDownload seconds. The percentage
                                 ' counts the current block: block index 4 of 10 shows 50%.
@@ -189,12 +189,12 @@ Public Class InvioFile
                                     Debug.WriteLine(stato)
                                     ultimoaggiornamento = Now
                                 End If
-                                inizio = "download di " & file.NomeFileOriginale & " ciclo " & i.ToString & " scarica blocco"
+                                punto = "download di " & file.NomeFileOriginale & " ciclo " & i.ToString & " scarica blocco"
                                 Dim bloc() As Byte = ws.GetBlocco(token, file.Nome, i)
                                 stream.Write(bloc, 0, bloc.Length)
                                 i += 1
                             Loop
-                            inizio = "download di " & file.NomeFileOriginale & " fine ciclo"
+                            punto = "download di " & file.NomeFileOriginale & " fine ciclo"
                             stream.Close()
                             stream = Nothing
                             ' An interrupted download is left as a .tmp file. It is neither
@@ -202,30 +202,30 @@ Public Class InvioFile
                             If i < file.NumeroBlocchi Then
                                 Exit For
                             End If
-                            inizio = "download di " & file.NomeFileOriginale & " chiuso stream"
+                            punto = "download di " & file.NomeFileOriginale & " chiuso stream"
                             stato = "download di " & file.NomeFileOriginale & " (" & Format(file.Dimensione / 1024, "0") & "k) OK"
                             Debug.WriteLine(stato)
-                            inizio = "download di " & file.NomeFileOriginale & " rinomna file"
+                            punto = "download di " & file.NomeFileOriginale & " rinomna file"
                             ' The rename stays in the inbound folder. It throws if a file with the
                             ' original name already exists there.
-                            My.Computer.FileSystem.RenameFile(blocco, file.NomeFileOriginale)
-                            Debug.WriteLine($"file {blocco} rinominato in {file.NomeFileOriginale}")
+                            My.Computer.FileSystem.RenameFile(FileTemporaneo, file.NomeFileOriginale)
+                            Debug.WriteLine($"file {FileTemporaneo} rinominato in {file.NomeFileOriginale}")
                             ' The queue entry is removed only after the rename succeeded, so a
                             ' failed file remains queued on the service.
                             If EliminaFileDaCoda Then
-                                inizio = "download di " & file.NomeFileOriginale & " elimina da coda"
+                                punto = "download di " & file.NomeFileOriginale & " elimina da coda"
                                 ws.DownloadCompletato(token, file.Nome)
                                 Debug.WriteLine(file.Nome & " eliminato da webservice")
                             End If
                         Catch exinterna As Exception
-                            Debug.WriteLine("Gestione eccezione interna al download di " & file.Nome & " al punto " & inizio & " - " & exinterna.Message)
+                            Debug.WriteLine("Gestione eccezione interna al download di " & file.Nome & " al punto " & punto & " - " & exinterna.Message)
                             ' Any error on a single file stops the whole receive loop. risp is
                             ' left unchanged, so the return value reflects only errors from the
                             ' outer handler.
                             Interrompi = True
                             Try
                                 errore = "File " & file.Nome & ": " & exinterna.Message
-                                stato = "Errore download [" & inizio & "] " & errore
+                                stato = "Errore download [" & punto & "] " & errore
                                 RaiseEvent NuovoErrore()
                                 If stream IsNot Nothing Then
                                     stream.Close()
@@ -243,9 +243,9 @@ Public Class InvioFile
                     System.Threading.Thread.Sleep(SecondiCicloRicevi * 1000)
                 End If
             Catch ex As Exception
-                Debug.WriteLine("Gestione eccezione esterna al punto " & inizio & " - " & ex.Message)
+                Debug.WriteLine("Gestione eccezione esterna al punto " & punto & " - " & ex.Message)
                 risp = False
-                errore = "Errore non gestito in procedura ""ricevi"" al punto """ & inizio & """ - " & ex.Message
+                errore = "Errore non gestito in procedura ""ricevi"" al punto """ & punto & """ - " & ex.Message
                 RaiseEvent NuovoErrore()
             End Try
             ' Without CicloAttesa the queue is processed exactly once.

@@ -62,7 +62,7 @@ Partial Public Class MainWindow
     Private _timer As System.Timers.Timer
     Private FinestraDiProgresso As FinestraProgresso
 
-    Public Delegate Sub NextPrimeDelegate(ByVal Messaggio As String)
+    Public Delegate Sub AggiornaLabelWIPDelegate(ByVal Messaggio As String)
 
     Public PossibiliCopie As New List(Of Integer) 'elenco dei possibili valori delle copie
 
@@ -1212,7 +1212,7 @@ FineControlloProfili:
 
                         NomeZipProfilo = CartellaUtenti & i & ".zip"
                         'scrivo la zip
-                        Me.Dispatcher.Invoke(New NextPrimeDelegate(AddressOf AggiornaLabelWIP1), _
+                        Me.Dispatcher.Invoke(New AggiornaLabelWIPDelegate(AddressOf AggiornaLabelWIP1), _
                                                             System.Windows.Threading.DispatcherPriority.Normal, _
                                                             "Salva " & ArgoPass(j).NomeProfilo)
 
@@ -1306,7 +1306,7 @@ FineControlloProfili:
                 Next
                 NomeFileValleRa = ArgoPass(0).DestinazioneFinale
 
-                Me.Dispatcher.Invoke(New NextPrimeDelegate(AddressOf AggiornaLabelWIP1), _
+                Me.Dispatcher.Invoke(New AggiornaLabelWIPDelegate(AddressOf AggiornaLabelWIP1), _
                                                             System.Windows.Threading.DispatcherPriority.Normal, _
                                                             "Salvataggio file .ValleRa")
 
@@ -1320,7 +1320,7 @@ FineControlloProfili:
             Next
             Directory.Delete(CartellaUtenti)
 
-            Me.Dispatcher.Invoke(New NextPrimeDelegate(AddressOf AggiornaLabelWIP1), _
+            Me.Dispatcher.Invoke(New AggiornaLabelWIPDelegate(AddressOf AggiornaLabelWIP1), _
                                                         System.Windows.Threading.DispatcherPriority.Normal, _
                                                         "File ValleRa Completato")
             ZipFileEInviaAHFBGW1.ReportProgress(100)
@@ -1353,7 +1353,7 @@ FineControlloProfili:
     End Function
 
     Public Sub Handler(sender As Object, e As Timers.ElapsedEventArgs)
-        Me.Dispatcher.Invoke(New NextPrimeDelegate(AddressOf AggiornaLabelWIP1), _
+        Me.Dispatcher.Invoke(New AggiornaLabelWIPDelegate(AddressOf AggiornaLabelWIP1), _
                                                             System.Windows.Threading.DispatcherPriority.Normal, _
                                                             "")
 
@@ -1559,10 +1559,8 @@ MostraSintesi:
     Public Sub ScriviLog(ByVal Frase As String, Popup As Boolean)
         Try
 
-            Dim Percentuale As String
-            Percentuale = NomeCompletoFileLog
             Dim objWriter As System.IO.StreamWriter
-            objWriter = System.IO.File.AppendText(Percentuale)
+            objWriter = System.IO.File.AppendText(NomeCompletoFileLog)
             'Scrive all'interno del file
             objWriter.WriteLine(Now & " " & Frase)
             objWriter.Close()

@@ -2,11 +2,11 @@ Imports System.Windows.Data
 Imports System.Globalization
 
 ''' <summary>
-''' Despite its name, this returns False only for exactly 100. Every other value, zero included,
-''' gives True.
+''' False only for exactly 100, the opposite of Convertitore100True. Every other value, zero
+''' included, gives True.
 ''' </summary>
 <ValueConversion(GetType(Integer), GetType(Boolean))>
-Public Class ConvertitoreZeroTrue
+Public Class Convertitore100False
     Implements IValueConverter
 
     Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.Convert
