@@ -294,7 +294,6 @@ Errore:
     Sub CaricaPdfMemomria(FileSel)
 
         Dim reader As PdfReader
-        Dim NumeroPagine As Integer
         Dim rect As iTextSharp.text.Rectangle
         TestFileName = FileSel
         ' There is no handler here, so errors from opening the file reach the caller.
@@ -338,7 +337,7 @@ Errore:
     Sub CaricaTifMemomria(FileSel)
 
         Dim tags() As FieldValue
-        Dim Soglia As Long, Fattore As Double
+        Dim Fattore As Double
         Dim Soglia1, Soglia2, Soglia3 As Integer
         Dim Unita As Boolean
         Unita = True

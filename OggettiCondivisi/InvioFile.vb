@@ -1,7 +1,7 @@
 Imports System.IO
 Public Class InvioFile
     'invio di un file in blocchi di grandezza variabile dal server indicato in funzione del blockSize
-    Private _ws As WsScambio.scambioSoap = Nothing
+    Private _ws As WsScambio.scambioSoapClient = Nothing
     Protected ReadOnly Property ws As WsScambio.scambioSoapClient
         Get
             ' The client is created on first use when the constructor did not set it.
@@ -61,7 +61,7 @@ Public Class InvioFile
             Interrompi = False
             If My.Computer.FileSystem.FileExists(percorso) Then
                 file = New IO.FileStream(percorso, IO.FileMode.Open, IO.FileAccess.Read)
-                Dim dimBlocco, dimFile, ByteDaInviare, letture, dimLetture As Long
+                Dim dimBlocco, dimFile, ByteDaInviare, letture As Long
                 dimBlocco = ws.GetDimensioneBlocco(token)
 
                 dimFile = file.Length
@@ -125,7 +125,6 @@ Public Class InvioFile
             Return _stato
         End Get
         Set(value As String)
-            Dim mod_stato As Boolean = value <> _stato
             _stato = value
         End Set
     End Property
@@ -148,7 +147,6 @@ Public Class InvioFile
             Dim punto As String = "inizio"
             stato = "attesa"
             Try
-                Dim ciclo As Integer = 1
                 punto = "ricevo coda web service"
                 Dim coda As WsScambio.FileDaStampare() = ws.CodaRicezione(token, negozio)
                 Debug.WriteLine("Coda ricezione: " & coda.Count.ToString & " elementi")
@@ -235,7 +233,6 @@ Public Class InvioFile
                             End Try
                         End Try
                     End If
-                    ciclo += 1
                 Next
                 If CicloAttesa And Not Interrompi Then
                     ' The calling thread is blocked; a stop requested during the wait takes effect

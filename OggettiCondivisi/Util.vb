@@ -13,8 +13,8 @@ Public Class Util
         Try
             Dim sh As WsScambio.scambioSoapClient = WsScambio()
             Dim v As String = sh.VersioneAttualeSprint()
-            ' A null reply throws here and lands in the Catch, which also yields Nothing.
-            If v.ToString() <> "" Then
+            ' A null reply equals "" here, so it also yields Nothing.
+            If v <> "" Then
                 ' The reply must have exactly four dot-separated parts; "2.3.1" or "2.3.1.4.5"
                 ' is ignored.
                 Dim splittata() As String = Split(v, ".")

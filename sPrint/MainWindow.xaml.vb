@@ -173,7 +173,6 @@ Partial Public Class MainWindow
             Dim ass As Reflection.Assembly = Reflection.Assembly.GetEntryAssembly
             Dim Assemblyname As System.Reflection.AssemblyName = ass.GetName
             Dim Version As Version = Assemblyname.Version
-            Dim Dizionario As New List(Of String)
 
             'leggo versione e disclaimer
             Step1 = "aggiornamento sprint"
@@ -475,7 +474,7 @@ Partial Public Class MainWindow
             Dim Q, i, N As Integer
             N = Selezionati.Count - 1
             For Q = N To 0 Step -1
-                i = Selezionati(Q).ToString
+                i = Selezionati(Q)
                 Source.RemoveAt(i)
             Next
             AggiornaIDSource()
@@ -512,14 +511,8 @@ Partial Public Class MainWindow
             'recupera l'oggetto richiesto
             Dim orig As FrameworkElement = e.OriginalSource
             If Microsoft.VisualBasic.Left(orig.Name, 8) = "ButtonHF" Then
-                'ricavo il pulsante di stampa su cui è stato effrettuato il click
-                Dim btn As Button = orig
-                'recupero il menu contestuale del pulsante
-                Dim Menu As ContextMenu = btn.ContextMenu
-
                 'recupero il profilo associato al pulsante
-                Dim torig As FrameworkElement = orig
-                Dim profilo As ProfiloStampa = torig.DataContext
+                Dim profilo As ProfiloStampa = orig.DataContext
                 'assegno il profilo alle lavorazioni con profilo abilitato che sono già presenti nella lista
                 AssegnaProfilo(profilo.Nome, profilo.Formato, profilo.FormatoDiStampa, profilo.DecrizioneBreve)
             End If
@@ -1007,7 +1000,7 @@ FineControlloProfili:
 
             'imposto il tag
             Dim SecondaLettura As Boolean = False
-            Dim i, j As Integer
+            Dim i As Integer
             'tagggo tutti i file
             Step1 = "legge tag"
             For Each ProntoStampa As FileDaStampareCaricati In Source
@@ -1129,7 +1122,7 @@ FineControlloProfili:
 
             'creazione file zip
             Dim PosOrg, i As Integer
-            Dim NomeZip, NomeProfilo, NomeOriginale, NomeFileZip, NomeZipProfilo, StatusStepZip As String
+            Dim NomeZip, NomeProfilo, NomeFileZip, NomeZipProfilo, StatusStepZip As String
             Dim ListaFileDaCopiare As New List(Of FileZipProfiloDaCopiare)
             'lista che conserva i file da zippare
             Dim DatiDaZippare As New List(Of FileDaZippare)

@@ -13,8 +13,6 @@ Public Class TraduttoreSintesi
         Dim TotaliPiccola As Integer = 0
         Dim TotaliGrande As Integer = 0
         Dim TotaliNonDefiniti As Integer = 0
-        Dim i As Integer
-        Dim Trovato As Boolean = False
         ' The total counts every row, whatever its macchina value.
         TotaliTaglio = value.Items.Count
 
