@@ -812,7 +812,7 @@ Partial Public Class MainWindow
         Dim PercorsoOrigine, NomeOriginale As String
         For I = 0 To MyFiles.Length - 1
             NomeOriginale = Path.GetFileName(MyFiles(I))
-            PercorsoOrigine = Util.PulisciNomeFile(NomeOriginale, 20)
+            PercorsoOrigine = Util.PulisciNomeFile(NomeOriginale, FunzioniCondivise.LunghezzaNomeFileOriginale)
             If Not NomeOriginale = PercorsoOrigine And Not AvvertimentoNomeFile Then
                 If MessageBox.Show("Attenzione: i file saranno rinominati prima di essere inviati alla stampa, ed esempio:" & Environment.NewLine &
                                    "   ->  " & NomeOriginale & Environment.NewLine &
@@ -823,7 +823,7 @@ Partial Public Class MainWindow
                                    " - ok caratteri alfabetici standard (a-z)" & Environment.NewLine &
                                    " - ok numeri (0-9) " & Environment.NewLine &
                                    " - ok trattino alto ""-"" e basso ""_""" & Environment.NewLine &
-                                   " - lunghezza massima " & (20).ToString & " caratteri più l'estensione " & Environment.NewLine &
+                                   " - lunghezza massima " & FunzioniCondivise.LunghezzaNomeFileOriginale.ToString & " caratteri più l'estensione " & Environment.NewLine &
                                    Environment.NewLine &
                                    "Vuoi rinominare manualmente i file prima di caricarli in Sprint? (se rispondi NO, saranno trasmessi con il nome originale e poi rinominati per l'invio in stampa)" & Environment.NewLine &
                                    "Questo avviso non sarà ripetuto nella corrente sessione di Sprint.", "Nome file non standard",
@@ -1155,8 +1155,8 @@ FineControlloProfili:
                 Percorso = ArgoPass(j).FoderOrigine + ArgoPass(j).FileOrigine
 
                 If UsaIdFile Then
-                    NomeFileZip = Util.PulisciNomeFile(ArgoPass(j).FileOrigine, 20)
-                    NomeFileZip = "dpt" & ArgoPass(j).TAG & IIf(NomeFileZip.StartsWith("."), "", "_") & NomeFileZip
+                    NomeFileZip = Util.PulisciNomeFile(ArgoPass(j).FileOrigine, FunzioniCondivise.LunghezzaNomeFileOriginale)
+                    NomeFileZip = FunzioniCondivise.PrefissoTag & ArgoPass(j).TAG & IIf(NomeFileZip.StartsWith("."), "", "_") & NomeFileZip
                     NomeZip = NomeFileZip
                 Else
                     ''ottengo il nome del file da inserire nello zip

@@ -44,7 +44,7 @@ Public Class SelezioneCentro
     End Sub
 
     Private Sub MappaFirenze_MouseDown(sender As Object, e As Input.MouseButtonEventArgs) Handles MappaFirenze.MouseDown
-        CambioSelezione(4)
+        CambioSelezione(Util.IdCentroFirenze)
     End Sub
 
     Private Sub MappaPisa_MouseDown(sender As Object, e As Input.MouseButtonEventArgs) Handles MappaPisa.MouseDown
