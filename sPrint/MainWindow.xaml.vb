@@ -809,15 +809,15 @@ Partial Public Class MainWindow
         'verifco la validità dei file
         FileNonDrop = 0
         Dim I As Integer
-        Dim PercorsoOrigine, NomeOriginale As String
+        Dim NomePulito, NomeOriginale As String
         For I = 0 To MyFiles.Length - 1
             NomeOriginale = Path.GetFileName(MyFiles(I))
-            PercorsoOrigine = Util.PulisciNomeFile(NomeOriginale, FunzioniCondivise.LunghezzaNomeFileOriginale)
-            If Not NomeOriginale = PercorsoOrigine And Not AvvertimentoNomeFile Then
+            NomePulito = Util.PulisciNomeFile(NomeOriginale, FunzioniCondivise.LunghezzaNomeFileOriginale)
+            If Not NomeOriginale = NomePulito And Not AvvertimentoNomeFile Then
                 If MessageBox.Show("Attenzione: i file saranno rinominati prima di essere inviati alla stampa, ed esempio:" & Environment.NewLine &
                                    "   ->  " & NomeOriginale & Environment.NewLine &
                                    "        diventerà" & Environment.NewLine &
-                                   "  ->   " & PercorsoOrigine & Environment.NewLine &
+                                   "  ->   " & NomePulito & Environment.NewLine &
                                    Environment.NewLine &
                                    "Per migliorare la gestione, ti consigliamo di rinominare i file prima di caricarli in Sprint, secondo i seguenti criteri:" & Environment.NewLine &
                                    " - ok caratteri alfabetici standard (a-z)" & Environment.NewLine &
@@ -1122,7 +1122,7 @@ FineControlloProfili:
 
             'creazione file zip
             Dim PosOrg, i As Integer
-            Dim NomeZip, NomeProfilo, NomeFileZip, NomeZipProfilo, StatusStepZip As String
+            Dim NomeZip, NomeProfilo, NomeFileZip, NomeZipProfilo, NomeFinaleZip As String
             Dim ListaFileDaCopiare As New List(Of FileZipProfiloDaCopiare)
             'lista che conserva i file da zippare
             Dim DatiDaZippare As New List(Of FileDaZippare)
@@ -1211,15 +1211,15 @@ FineControlloProfili:
 
                         ZipFile.Save(NomeZipProfilo)
 
-                        'cambio stato alla posizione finale del file
-                        StatusStepZip = ArgoPass(j).NomeProfilo & "_" & ArgoPass(j).NomeUtente & ".zip"
+                        'nome con cui la zip del profilo entra nel file .ValleRa
+                        NomeFinaleZip = ArgoPass(j).NomeProfilo & "_" & ArgoPass(j).NomeUtente & ".zip"
 
                         'una volta zippato elimino tutti i file di quel profilo che ho messo nella zip 
                         PosOrg = 0
                         'elimino le entry
                         ZipFile.RemoveEntries(ZipFile.SelectEntries("*.*"))
                         'memorizzo le informazioni nella lista
-                        ListaFileDaCopiare.Add(New FileZipProfiloDaCopiare With {.NomeFinale = StatusStepZip,
+                        ListaFileDaCopiare.Add(New FileZipProfiloDaCopiare With {.NomeFinale = NomeFinaleZip,
                                     .StreamZip = NomeZipProfilo})
                     End Using
 
