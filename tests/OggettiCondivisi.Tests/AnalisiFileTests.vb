@@ -1,7 +1,7 @@
 Imports BitMiracle.LibTiff.Classic
 
 ''' <summary>
-''' L1: FileDaStampare on files made by the tests.
+''' FileDaStampare on files made by the tests.
 ''' </summary>
 Public Class AnalisiFileTests
 

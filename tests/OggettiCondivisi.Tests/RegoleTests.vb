@@ -1,5 +1,5 @@
 ''' <summary>
-''' L2, L5, L6 and L7: the format rules, the helpers and the model rules.
+''' The format rules, the helpers and the model rules.
 ''' </summary>
 Public Class RegoleTests
 

@@ -35,7 +35,7 @@ Public Class ServerDiProva
 End Class
 
 ''' <summary>
-''' L3, L4, L5, L6 and L8 against the stand-in server.
+''' Upload, receive, ids, versions, profiles, the report and an Async form, against the stand-in server.
 ''' </summary>
 Public Class ServizioTests
     Implements IClassFixture(Of ServerDiProva)
