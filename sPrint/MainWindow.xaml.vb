@@ -996,7 +996,6 @@ FineControlloProfili:
 
 
             Dim PercorsoCorrenteHF As String = ""
-            Dim Dialogo As New Microsoft.Win32.OpenFileDialog
 
             'imposto il tag
             Dim SecondaLettura As Boolean = False
