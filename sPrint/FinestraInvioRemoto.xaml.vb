@@ -61,11 +61,11 @@ Public Class FinestraInvioRemoto
                     End Select
                 Next
                 Dim MemoriaCommessa As New IO.MemoryStream
-                Dim MyEntryCommessa As New ZipEntry
+                Dim MyEntryCommessa As ZipEntry
 
 
                 Dim MemoriaFile As New IO.MemoryStream
-                Dim MyEntryFile As New ZipEntry
+                Dim MyEntryFile As ZipEntry
 
 
                 MyEntryCommessa = zip.Where(Function(p) p.FileName.Equals("DatiCommessa.xml")).FirstOrDefault
