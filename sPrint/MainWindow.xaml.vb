@@ -975,16 +975,11 @@ FineControlloProfili:
             'creazione di un file temporaneo all'interno della cartella utente che conserva i nomi 
             Step1 = "serializzazione"
             Dim serializer As New XmlSerializer(GetType(List(Of String)))
-            Dim CartellaUtenti As String
-            If My.Settings.AbilitaCartellaNomeClienti And Directory.Exists(My.Settings.CartellaNomeClienti.ToString) Then
-                CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Settings.CartellaNomeClienti.ToString)
-            Else
-                CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
-            End If
+            Dim FileNomiClienti As String = PercorsoNomiClienti()
 
             'serializzo
             Step1 = "crea stream"
-            Dim stream As FileStream = File.Create(CartellaUtenti & "NomeUtenti.tmp")
+            Dim stream As FileStream = File.Create(FileNomiClienti)
             Dim writer As New StreamWriter(stream)
             serializer.Serialize(writer, NomiClienti)
             writer.Close()
@@ -1399,16 +1394,11 @@ FineControlloProfili:
 
             'carico la lista dei nomi 
             NomiClienti.Clear()
-            Dim CartellaUtenti As String
             Try
-                If My.Settings.AbilitaCartellaNomeClienti And Directory.Exists(My.Settings.CartellaNomeClienti.ToString) Then
-                    CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Settings.CartellaNomeClienti.ToString)
-                Else
-                    CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
-                End If
-                If File.Exists(CartellaUtenti & "NomeUtenti.tmp") Then
+                Dim FileNomiClienti As String = PercorsoNomiClienti()
+                If File.Exists(FileNomiClienti) Then
                     Dim serializer As New XmlSerializer(GetType(List(Of String)))
-                    Using fstream As New StreamReader(CartellaUtenti & "NomeUtenti.tmp")
+                    Using fstream As New StreamReader(FileNomiClienti)
                         NomiClienti.AddRange(serializer.Deserialize(fstream))
                     End Using
                 End If
@@ -1425,6 +1415,20 @@ FineControlloProfili:
             ScriviLog("Errore invio:" & Environment.NewLine & ex.Message, True)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' File dello storico dei nomi cliente: nella cartella condivisa, se abilitata ed esistente,
+    ''' altrimenti nella cartella dati dell'utente.
+    ''' </summary>
+    Private Function PercorsoNomiClienti() As String
+        Dim CartellaUtenti As String
+        If My.Settings.AbilitaCartellaNomeClienti And Directory.Exists(My.Settings.CartellaNomeClienti.ToString) Then
+            CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Settings.CartellaNomeClienti.ToString)
+        Else
+            CartellaUtenti = FunzioniCondivise.AssicuraPercorsoBarra(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
+        End If
+        Return CartellaUtenti & "NomeUtenti.tmp"
+    End Function
 
     '*****************************************************************************************************
     'Messaggi informativi
